@@ -5,6 +5,7 @@ Imports GPSLite
 
 Module Program
     Sub Main(ByVal args() As String)
+        ' An interval of -1 lets the first position out at once, even within msavl's first millisecond.
         Dim mAVL As New msavl With {.UseIVL = True, .MobileDB = args(0), .UseAVL = True, .RemoteIP = "127.0.0.1", .SendAVLInterval = -1}
         Console.WriteLine("SetMapSyncData: " & mAVL.SetMapSyncData(args(1)))
 

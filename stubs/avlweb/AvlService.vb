@@ -127,7 +127,7 @@ Public Class AvlService
                 Next
                 Return mFound.Count > 0
             Case "DeleteAVLGroup"
-                Rows("GroupVehicles", "GroupID", a("groupid")).ForEach(Sub(r) r.Delete())
+                Delete(Rows("GroupVehicles", "GroupID", a("groupid")))
                 Return Delete(Rows("Groups", "GroupID", a("groupid")))
             Case "AddVehToGroup"
                 If Rows("Groups", "GroupID", a("groupid")).Count = 0 Then Return False
