@@ -105,15 +105,15 @@ Public Class AvlService
 
     Private Function Answer(ByVal argOperation As String, ByVal a As Dictionary(Of String, String)) As Object
         Select Case argOperation
-            Case "GetVehicles" : Return Copy("Vehicles", Rows("Vehicles", "CustID", a("custid")))
-            Case "GetVehicleStatus" : Return Copy("VehicleStatus", Rows("VehicleStatus"))
-            Case "LoadLocations" : Return Copy("Locations", Rows("Locations"))
-            Case "LoadAVLSymbols" : Return Copy("AVLSymbols", Rows("AVLSymbols"))
-            Case "LoadAVLColors" : Return Copy("AVLColors", Rows("AVLColors"))
-            Case "GetCADEvent" : Return Copy("CADEvent", Rows("CADEvent"))
-            Case "GetCallLocate" : Return Copy("CallLocate", Rows("CallLocate", "UserID", a("userid")))
-            Case "FillGroupList" : Return Copy("Groups", Rows("Groups", "CustID", a("custid")))
-            Case "FillGroupVehList" : Return Copy("GroupVehicles", Rows("GroupVehicles", "GroupID", a("groupid")))
+            Case "GetVehicles" : Return Copy("Vehicles", "CustID", a("custid"))
+            Case "GetVehicleStatus" : Return Copy("VehicleStatus")
+            Case "LoadLocations" : Return Copy("Locations")
+            Case "LoadAVLSymbols" : Return Copy("AVLSymbols")
+            Case "LoadAVLColors" : Return Copy("AVLColors")
+            Case "GetCADEvent" : Return Copy("CADEvent")
+            Case "GetCallLocate" : Return Copy("CallLocate", "UserID", a("userid"))
+            Case "FillGroupList" : Return Copy("Groups", "CustID", a("custid"))
+            Case "FillGroupVehList" : Return Copy("GroupVehicles", "GroupID", a("groupid"))
             Case "AddAVLGroup"
                 Dim mGroups As DataTable = mData.Tables("Groups")
                 Dim mId As Integer = mGroups.Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("GroupID"))).DefaultIfEmpty(0).Max() + 1
@@ -158,9 +158,10 @@ Public Class AvlService
         Return argRows.Count > 0
     End Function
 
-    Private Function Copy(ByVal argTable As String, ByVal argRows As List(Of DataRow)) As DataSet
+    ' A DataSet holding a copy of the rows that Rows gives.
+    Private Function Copy(ByVal argTable As String, Optional ByVal argColumn As String = Nothing, Optional ByVal argValue As String = Nothing) As DataSet
         Dim mTable As DataTable = mData.Tables(argTable).Clone()
-        argRows.ForEach(Sub(r) mTable.ImportRow(r))
+        Rows(argTable, argColumn, argValue).ForEach(Sub(r) mTable.ImportRow(r))
         Dim mResult As New DataSet()
         mResult.Tables.Add(mTable)
         mResult.AcceptChanges()
