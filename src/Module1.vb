@@ -53,7 +53,7 @@ Module Module1
     End Function
     ''' <summary>
     ''' Not a key=value reader. It finds a line equal to argKey, ignoring case, and returns the line
-    ''' after it. A missing file or no match gives "".
+    ''' after it. A missing file, no match or no line after the key gives "".
     ''' </summary>
     Friend Function ReadINI(ByVal argFile As String, ByVal argKey As String) As String
         Dim mStrRead As String
@@ -68,7 +68,7 @@ Module Module1
             While Not EOF(1)
                 mStrRead = LineInput(1)
                 If UCase(mStrRead) = UCase(argKey) Then
-                    mStrRead = LineInput(1)
+                    If EOF(1) Then mStrRead = "" Else mStrRead = LineInput(1)
                     ReadINI = mStrRead
                     FileClose()
                     Exit Function
