@@ -236,10 +236,12 @@ Public Class msavl
 
                 ' Opened on first use with the MobileDB value current then, and kept for later
                 ' calls. A later MobileDB change is not picked up.
+                ' A connect that throws leaves it unset, so the next call tries again.
                 If mobjConn Is Nothing Then
-                    mobjConn = New clsGsConn5
+                    Dim objConn As New clsGsConn5
 
-                    mobjConn.ConnectADO_Access(mvarMobileDB)
+                    objConn.ConnectADO_Access(mvarMobileDB)
+                    mobjConn = objConn
                 End If
 
                 ' Update event table
@@ -283,6 +285,7 @@ Public Class msavl
                             objRS("Event_User_ID").Value = "DEFAULT"
                             objRS.Update()
                         End If
+                        objRS.Close()
 
 
                     End If

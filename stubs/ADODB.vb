@@ -35,6 +35,11 @@ Namespace ADODB
             If mRow.RowState = DataRowState.Detached Then mTable.Rows.Add(mRow)
             mSave()
         End Sub
+
+        ' Releases the current record.
+        Public Sub Close()
+            mRow = Nothing
+        End Sub
     End Class
 
     Public Class Field
