@@ -408,7 +408,7 @@ ByVal ResultAsMiles As Boolean) As Double
         OrientPolygonClockwise(work_points)
 
         ' Create the triangle array.
-        Dim triangles() As Triangle = New Triangle(0 - 1) {}
+        Dim triangles() As Triangle = New Triangle(-1) {}
 
         ' Repeatedly remove ears.
         Do While work_points.Length > 3
@@ -427,7 +427,7 @@ ByVal ResultAsMiles As Boolean) As Double
 
     Friend Function GetPerp(ByRef RetX As Double, ByRef RetY As Double, ByVal LinePt1 As PointF, ByVal LinePt2 As PointF, ByVal PickPt As PointF) As Boolean
         ' Returns the x and y coordinates of the perpendicular point on the Line Pt1/Pt2 from the Pick Point
-        Dim ua As Double, YInt1 As Double, slope1 As Double, YInt2 As Double, slope2 As Double
+        Dim YInt1 As Double, slope1 As Double, YInt2 As Double, slope2 As Double
         ' A line whose X values differ by less than 0.01 is treated as vertical, while horizontal
         ' needs exactly equal Y. Example: line (0,0)-(2,2) and pick point (0,2) give slopes 1 and
         ' -1, intercepts 0 and 2, and a foot at (1,1).
